@@ -110,13 +110,12 @@ int DirectIO(Printer *p, const unsigned char *writeData, int writeNum, unsigned 
     return rc ? rc : ReadData(p, readData, readNum, preadedNum);
 }
 
-/* Formats one ZPL command and sends it to the port. */
+/* Formats one ZPL command and sends it to the port; WriteData checks the handle and the port. */
 static int zpl(Printer *p, const char *format, ...)
 {
     va_list args;
     char *command;
-    int n, rc = port(p);
-    if (rc) return rc;
+    int n, rc;
     va_start(args, format);
     n = vasprintf(&command, format, args);
     va_end(args);
@@ -234,7 +233,7 @@ int ZPL_PrintImage(Printer *p, int xPos, int yPos, const char *imgName)
     unsigned char *bmp = NULL, *pixels, *palette;
     char *hex = NULL;
     long size;
-    int rc = port(p), width, height, bpp, stride, rowBytes, row, x;
+    int rc = port(p), width, height, rows, bpp, stride, rowBytes, row, x;
     if (rc) return rc;
     if (empty(imgName)) return E_INVALID_PARAMETER;
     if (!(f = fopen(imgName, "rb"))) return E_IMAGE;
@@ -249,10 +248,11 @@ int ZPL_PrintImage(Printer *p, int xPos, int yPos, const char *imgName)
     palette = bmp + 14 + le(bmp + 14, 4);
     stride = (width * bpp + 31) / 32 * 4;
     rowBytes = (width + 7) / 8;
-    if ((bpp != 1 && bpp != 24) || le(bmp + 30, 4) || width <= 0 || height == 0 || width > 1 << 15 || abs(height) > 1 << 15
-        || pixels + (long)stride * abs(height) > bmp + size || (bpp == 1 && palette + 8 > bmp + size)) goto done;
-    if (!(hex = malloc(2 * rowBytes * abs(height) + 1))) { rc = E_MEMORY; goto done; }
-    for (row = 0; row < abs(height); row++) {
+    rows = abs(height);
+    if ((bpp != 1 && bpp != 24) || le(bmp + 30, 4) || width <= 0 || rows == 0 || width > 1 << 15 || rows > 1 << 15
+        || pixels + (long)stride * rows > bmp + size || (bpp == 1 && palette + 8 > bmp + size)) goto done;
+    if (!(hex = malloc(2 * rowBytes * rows + 1))) { rc = E_MEMORY; goto done; }
+    for (row = 0; row < rows; row++) {
         /* Rows are stored bottom-up unless the height is negative. */
         const unsigned char *line = pixels + (long)stride * (height > 0 ? height - 1 - row : row);
         for (x = 0; x < rowBytes * 8; x += 8) {
@@ -263,7 +263,7 @@ int ZPL_PrintImage(Printer *p, int xPos, int yPos, const char *imgName)
             sprintf(hex + 2 * (row * rowBytes + x / 8), "%02X", bits);
         }
     }
-    rc = zpl(p, "^FO%d,%d^GFA,%d,%d,%d,%s^FS\n", xPos, yPos, rowBytes * abs(height), rowBytes * abs(height), rowBytes, hex);
+    rc = zpl(p, "^FO%d,%d^GFA,%d,%d,%d,%s^FS\n", xPos, yPos, rowBytes * rows, rowBytes * rows, rowBytes, hex);
 done:
     fclose(f);
     free(bmp);
