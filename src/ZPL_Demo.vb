@@ -55,6 +55,7 @@ Public Class ZPL_Demo
                 iResult = printer.DemoPortClose()
                 iResult = printer.DemoPrinterDestroy()
             Else
+                iResult = printer.DemoPrinterDestroy()
                 MessageBox.Show("Usb Device not found.")
                 Me.Close()
             End If

@@ -106,7 +106,7 @@ Public Class DemoPrinterTests
     <Fact>
     Public Sub CallsTheFormNeverMakesSendTheirCommands()
         Dim printer = OpenPrinter()
-        Assert.Equal(0, printer.DemoSetPrintRate(2, "4", 3))
+        Assert.Equal(0, printer.DemoSetPrintRate(2, 4, 3))
         Assert.Equal(0, printer.DemoSetDiagnosticsMode(1))
         Assert.Equal(0, printer.DemoSetDiagnosticsMode(0))
         Assert.Equal(0, printer.DemoPrintConfigurationLabel())

@@ -258,7 +258,7 @@ Public Class DemoPrinter
     Public Function DemoSetPrintOrientation(orientation As Int32) As Int32
         Return ZPL_SetPrintOrientation(printer, orientation)
     End Function
-    Public Function DemoSetPrintRate(printSpeed As Int32, slewSpeed As String, backfeedSpeed As Int32) As Int32
+    Public Function DemoSetPrintRate(printSpeed As Int32, slewSpeed As Int32, backfeedSpeed As Int32) As Int32
         Return ZPL_SetPrintRate(printer, printSpeed, slewSpeed, backfeedSpeed)
     End Function
     Public Function DemoSetPrintDarkness(darkness As Int32) As Int32
