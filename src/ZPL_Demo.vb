@@ -20,7 +20,7 @@ Public Class ZPL_Demo
                 iResult = printer.DemoSetPrintOrientation(0)
 
                 ' PrintBarcode
-                iResult = printer.DemoPrintImage(100, 100, "D:\\1.bmp")
+                iResult = printer.DemoPrintImage(100, 100, "D:\1.bmp")
                 iResult = printer.DemoPdf417(100, 250, 0, 2, 20, 2, 5, 5, "N"c, "0010101101")
 
                 iResult = printer.DemoBarCode39(100, 400, 0, 3, 50, "Y"c, "Y"c, "Y"c, "0123456")
