@@ -19,7 +19,7 @@ Public Class DemoPrinter
     ''' before it reaches the SDK. Every Char argument is sent as a single byte. Characters outside
     ''' that code page do not arrive unchanged.
     ''' </summary>
-    Public Const charSet As System.Runtime.InteropServices.CharSet = System.Runtime.InteropServices.CharSet.Ansi
+    Public Const charSet As CharSet = CharSet.Ansi
     ''' <summary>
     ''' StdCall and the exact EntryPoint spelling must match the native exports. If the convention
     ''' or the argument list drifts from the native side, the stack or arguments are corrupted
